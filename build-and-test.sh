@@ -1,0 +1,37 @@
+#!/usr/bin/env bash
+# Installs what is missing, builds every part and runs every test under Mono.
+# Closes with one line: "N passed, N failed".
+set -u
+cd "$(dirname "$0")"
+
+need=()
+command -v mono >/dev/null || need+=(mono-complete)
+command -v xvfb-run >/dev/null || need+=(xvfb xauth)
+command -v gcc >/dev/null || need+=(gcc)
+if [ ${#need[@]} -gt 0 ]; then
+  apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null || exit 1
+fi
+
+projects=(
+  001_DALNELIOUL20Client/src/DALNELIOUL20Client.csproj
+  001_DALNELIOUL20Client/Example/Example.csproj
+  001_DALNELIOUL20Client/Tests/DALNELIOUL20Client.Tests.csproj
+)
+for p in "${projects[@]}"; do
+  dotnet build -nologo -v q "$p" || { echo "build failed: $p"; echo "0 passed, 1 failed"; exit 1; }
+done
+
+runner=$(ls -d ~/.nuget/packages/xunit.runner.console/*/tools/net48 | tail -1)/xunit.console.exe
+results=$(mktemp -d)
+export MONO_IOMAP=all
+run() { # name, test assembly, [wrapper...]
+  local name=$1 dll=$2; shift 2
+  "$@" mono "$runner" "$dll" -xml "$results/$name.xml" || true
+}
+run ul20 001_DALNELIOUL20Client/Tests/bin/Debug/net48/DALNELIOUL20Client.Tests.dll
+
+passed=$(cat "$results"/*.xml 2>/dev/null | grep -o 'result="Pass"' | wc -l)
+failed=$(cat "$results"/*.xml 2>/dev/null | grep -o 'result="Fail"' | wc -l)
+[ "$(ls "$results" | wc -l)" -eq 1 ] || failed=$((failed + 1))
+echo "$passed passed, $failed failed"
+[ "$failed" -eq 0 ]
