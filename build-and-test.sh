@@ -17,6 +17,8 @@ projects=(
   001_DALNELIOUL20Client/src/DALNELIOUL20Client.csproj
   001_DALNELIOUL20Client/Example/Example.csproj
   001_DALNELIOUL20Client/Tests/DALNELIOUL20Client.Tests.csproj
+  002_KCalculator/src/KCalculator.vbproj
+  002_KCalculator/Tests/KCalculator.Tests.vbproj
   003_patcher/src/patcher.vbproj
   003_patcher/Tests/patcher.Tests.vbproj
 )
@@ -34,6 +36,7 @@ run() { # name, test assembly, [wrapper...]
   "$@" mono "$runner" "$dll" -xml "$results/$name.xml" || true
 }
 run ul20 001_DALNELIOUL20Client/Tests/bin/Debug/net48/DALNELIOUL20Client.Tests.dll
+run calculator 002_KCalculator/Tests/bin/Debug/net48/KCalculator.Tests.dll ./desktop.sh
 run patcher 003_patcher/Tests/bin/Debug/net48/patcher.Tests.dll ./desktop.sh
 
 passed=$(cat "$results"/*.xml 2>/dev/null | grep -o 'result="Pass"' | wc -l)

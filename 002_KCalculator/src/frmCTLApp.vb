@@ -72,7 +72,7 @@ Friend Class frmCTLApp
                     ' the last 3 characters are cut to leave "Open". Otherwise every "..." is
                     ' removed wherever it appears.
                     If intFound = Len(eventArgs.text) - 2 Then
-                        eventArgs.text = Left(eventArgs.text, Len(eventArgs.text) - 3)
+                        eventArgs.text = Microsoft.VisualBasic.Left(eventArgs.text, Len(eventArgs.text) - 3)
                     Else
                         eventArgs.text = Replace(eventArgs.text, "...", "")
                     End If
