@@ -26,14 +26,14 @@ for p in "${projects[@]}"; do
   dotnet build -nologo -v q "$p" || { echo "build failed: $p"; echo "0 passed, 1 failed"; exit 1; }
 done
 
-runner=$(ls -d ~/.nuget/packages/xunit.runner.console/*/tools/net48 | tail -1)/xunit.console.exe
+runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/*/tools/net48 | tail -1)/xunit.console.exe
 results=$(mktemp -d)
 export MONO_IOMAP=all
 runs=0
 run() { # name, test assembly, [wrapper...]
   local name=$1 dll=$2; shift 2
   runs=$((runs + 1))
-  "$@" mono "$runner" "$dll" -xml "$results/$name.xml" || true
+  timeout 900 "$@" mono "$runner" "$dll" -xml "$results/$name.xml" || true
 }
 run ul20 001_DALNELIOUL20Client/Tests/bin/Debug/net48/DALNELIOUL20Client.Tests.dll
 run calculator 002_KCalculator/Tests/bin/Debug/net48/KCalculator.Tests.dll ./desktop.sh
