@@ -1,6 +1,6 @@
 ''' <summary>
 ''' What the four calculator modes share: the display, the menu (Mode and Help, which frmCTLApp's
-''' hint control speaks), the keyboard that frmCTLApp hands on, and the calculator. A mode that
+''' hint control speaks), the keyboard that frmCTLApp hands on, and the arithmetic. A mode that
 ''' keeps its entries (Business, Statistics) lists each result of Enter, and F3 reads them.
 ''' </summary>
 Public MustInherit Class CalculatorWindow
