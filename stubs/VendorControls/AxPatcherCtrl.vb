@@ -12,7 +12,7 @@ Namespace AxPATCHERLib
 
         Private patchMutex As Mutex
 
-        Friend Shared ReadOnly Property StateDir As String
+        Private Shared ReadOnly Property StateDir As String
             Get
                 Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "DALNELIO", "Welnemex 3000")
             End Get

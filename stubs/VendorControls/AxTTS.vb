@@ -38,12 +38,6 @@ Namespace AxTTSLib
         ''' <summary>The one voice there is, as the events name it.</summary>
         Private Const Voice As Integer = 1
 
-        Private ReadOnly Property Speaking As Boolean
-            Get
-                Return voiceClock.Enabled
-            End Get
-        End Property
-
         ''' <summary>Stops what is being spoken and speaks the text.</summary>
         Public Sub Speak(ByVal text As String)
             StopSpeaking()
@@ -54,7 +48,7 @@ Namespace AxTTSLib
         End Sub
 
         Public Sub StopSpeaking()
-            If Not Speaking Then Exit Sub
+            If Not voiceClock.Enabled Then Exit Sub
             voiceClock.Stop()
             pieces.Clear()
             RaiseEvent SpeechStopped(Me, New _DTTSEvents_SpeechStoppedEvent(Voice))
