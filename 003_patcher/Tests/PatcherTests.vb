@@ -40,8 +40,12 @@ Public Class PatcherRunTests
         Using run As New PatchRun(flexClient:=True)
             PatchRun.Put(Path.Combine(run.Update, "Dutch", "Dutch.txt"), "woorden", Newer)
             PatchRun.Put(Path.Combine(run.Update, "Dutch", "CalcMsg.txt"), "rekenen", Newer)
+            PatchRun.Put(Path.Combine(run.Update, "SwitchUI", "SwitchUILanguage.exe"), "switcher", Newer)
+            PatchRun.Put(Path.Combine(run.Update, "SwitchUI", "nl", "SwitchUILanguage.resources.dll"), "nl resources", Newer)
+            PatchRun.Put(Path.Combine(PatchRun.AppData, "Patches", "Update 14.23.exe"), "sfx", Newer)
             Directory.CreateDirectory(Path.Combine(run.K3Dir, "Apps"))
             Directory.CreateDirectory(Path.Combine(run.SwitchUIDir, "Dutch", "Apps"))
+            Directory.CreateDirectory(Path.Combine(run.SwitchUIDir, "nl"))
 
             Assert.Equal(0, run.Patch("Dutch"))
 
@@ -49,6 +53,9 @@ Public Class PatcherRunTests
             Assert.Equal("rekenen", File.ReadAllText(Path.Combine(run.K3Dir, "Apps", "CalcMsg.txt")))
             Assert.Equal("woorden", File.ReadAllText(Path.Combine(run.SwitchUIDir, "Dutch", "Dutch.txt")))
             Assert.Equal("rekenen", File.ReadAllText(Path.Combine(run.SwitchUIDir, "Dutch", "Apps", "CalcMsg.txt")))
+            Assert.Equal("switcher", File.ReadAllText(Path.Combine(run.SwitchUIDir, "SwitchUILanguage.exe")))
+            Assert.Equal("nl resources", File.ReadAllText(Path.Combine(run.SwitchUIDir, "nl", "SwitchUILanguage.resources.dll")))
+            Assert.True(File.Exists(Path.Combine(PatchRun.AppData, "Patches", "Completed Patches", "Update 14.23.exe")))
         End Using
     End Sub
 

@@ -251,11 +251,11 @@ Friend Class frmPatcher
 
                     MyCopyFile("English\English.txt", System.IO.Path.Combine(SwitchUIDir, "English"))
 
-                    MyCopyFile("SwitchUI\SwitchUILanguage.exe", System.IO.Path.Combine(SwitchUIDir, "SwitchUILanguage.exe"))
-                    MyCopyFile("SwitchUI\de\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "de\SwitchUILanguage.resources.dll"))
-                    MyCopyFile("SwitchUI\en\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "en\SwitchUILanguage.resources.dll"))
-                    MyCopyFile("SwitchUI\fr\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "fr\SwitchUILanguage.resources.dll"))
-                    MyCopyFile("SwitchUI\nl\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "nl\SwitchUILanguage.resources.dll"))
+                    MyCopyFile("SwitchUI\SwitchUILanguage.exe", SwitchUIDir)
+                    MyCopyFile("SwitchUI\de\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "de"))
+                    MyCopyFile("SwitchUI\en\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "en"))
+                    MyCopyFile("SwitchUI\fr\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "fr"))
+                    MyCopyFile("SwitchUI\nl\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "nl"))
                 End If
 
             Case "French"
@@ -281,11 +281,11 @@ Friend Class frmPatcher
 
                     MyCopyFile("English\English.txt", System.IO.Path.Combine(SwitchUIDir, "English"))
 
-                    MyCopyFile("SwitchUI\SwitchUILanguage.exe", System.IO.Path.Combine(SwitchUIDir, "SwitchUILanguage.exe"))
-                    MyCopyFile("SwitchUI\de\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "de\SwitchUILanguage.resources.dll"))
-                    MyCopyFile("SwitchUI\en\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "en\SwitchUILanguage.resources.dll"))
-                    MyCopyFile("SwitchUI\fr\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "fr\SwitchUILanguage.resources.dll"))
-                    MyCopyFile("SwitchUI\nl\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "nl\SwitchUILanguage.resources.dll"))
+                    MyCopyFile("SwitchUI\SwitchUILanguage.exe", SwitchUIDir)
+                    MyCopyFile("SwitchUI\de\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "de"))
+                    MyCopyFile("SwitchUI\en\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "en"))
+                    MyCopyFile("SwitchUI\fr\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "fr"))
+                    MyCopyFile("SwitchUI\nl\SwitchUILanguage.resources.dll", System.IO.Path.Combine(SwitchUIDir, "nl"))
                 End If
 
             Case "Standard"
