@@ -56,15 +56,20 @@ Public Class PatchRun
 
     ''' <summary>Runs patcher.exe with these arguments and "-s"; gives its exit code.</summary>
     Public Function Patch(ByVal ParamArray args As String()) As Integer
-        Dim start As New ProcessStartInfo("mono", """" & Path.Combine(Update, "patcher.exe") & """ " & String.Join(" ", args) & " -s") With {
-            .UseShellExecute = False, .WorkingDirectory = Root}
-        start.EnvironmentVariables("PATH") = Path.GetFullPath(Path.Combine(Bin, "..", "..", "..", "..", "..", "stubs", "bin")) & ":" & Environment.GetEnvironmentVariable("PATH")
-        start.EnvironmentVariables("DALNELIO_STUB_LOG") = StubLog
-        start.EnvironmentVariables("MONO_IOMAP") = "all"
-        Using patcher = Process.Start(start)
+        Using patcher = Start(args)
             If Not patcher.WaitForExit(120000) Then patcher.Kill()
             Return patcher.ExitCode
         End Using
+    End Function
+
+    ''' <summary>Starts patcher.exe with these arguments and "-s", and does not wait for it.</summary>
+    Public Function Start(ByVal ParamArray args As String()) As Process
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(Update, "patcher.exe") & """ " & String.Join(" ", args) & " -s") With {
+            .UseShellExecute = False, .WorkingDirectory = Root}
+        info.EnvironmentVariables("PATH") = Path.GetFullPath(Path.Combine(Bin, "..", "..", "..", "..", "..", "stubs", "bin")) & ":" & Environment.GetEnvironmentVariable("PATH")
+        info.EnvironmentVariables("DALNELIO_STUB_LOG") = StubLog
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
+        Return Process.Start(info)
     End Function
 
     Public ReadOnly Property Log As String

@@ -60,6 +60,30 @@ Public Class PatcherRunTests
     End Sub
 
     <Fact>
+    Public Sub ASecondPatcherWaitsUntilTheFirstHasEnded()
+        Using run As New PatchRun()
+            PatchRun.Put(Path.Combine(run.Update, "AHD5Patch.exe"), "ahd", Newer)
+            Directory.CreateDirectory(Path.Combine(run.CommonDir, "AHD"))
+            Dim logFile = Path.Combine(run.K3Dir, "DALNELIO Patch Log.txt")
+            Using first = run.Start("Standard")
+                ' The first holds the patch control before it logs anything to the install folder.
+                Do Until File.Exists(logFile) AndAlso run.Log.Contains("Patching AHD html files")
+                    Assert.False(first.HasExited, "The first patcher ended before it reached the AHD patch.")
+                    Threading.Thread.Sleep(50)
+                Loop
+
+                Assert.Equal(0, run.Patch("Dutch"))
+                Assert.True(first.HasExited)
+            End Using
+
+            Dim lines = File.ReadAllLines(logFile)
+            Dim firstEnded = Array.FindIndex(lines, Function(line) line.Contains("kesireader.xpi"))
+            Dim secondBegan = Array.FindIndex(lines, Function(line) line.Contains("which brings Dutch Welnemex 3000"))
+            Assert.InRange(firstEnded, 0, secondBegan - 1)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AnInstalledExeOfAnotherVersionStopsThePatch()
         Using run As New PatchRun()
             File.Copy(GetType(PatcherRunTests).Assembly.Location, Path.Combine(run.K3Dir, "Welnemex 3000.exe"))

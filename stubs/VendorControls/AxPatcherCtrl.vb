@@ -1,8 +1,9 @@
 ' Stand-in for the vendor's patch control (AxInterop.PATCHERLib), which is not to be had here.
-' GetPatchControlMutex keeps a second patcher out until this control is disposed;
-' InstalledPatchIDs and MoveFile keep what they are given in files under
-' CommonApplicationData/DALNELIO/Welnemex 3000 (InstalledPatchIDs.txt, PendingFileMoves.txt),
-' where the next run, and the next reboot, would find them.
+' GetPatchControlMutex keeps a second patcher out until this control is disposed or its process
+' ends: it locks PatchControl.lock, as a named mutex is seen only inside one process here.
+' InstalledPatchIDs and MoveFile keep what they are given in files (InstalledPatchIDs.txt,
+' PendingFileMoves.txt). All three lie under CommonApplicationData/DALNELIO/Welnemex 3000, where
+' other patchers, the next run and the next reboot would find them.
 Imports System.IO
 Imports System.Threading
 
@@ -10,7 +11,7 @@ Namespace AxPATCHERLib
     Public Class AxPatcherCtrl
         Inherits HostableControl
 
-        Private patchMutex As Mutex
+        Private patchLock As FileStream
 
         Private Shared ReadOnly Property StateDir As String
             Get
@@ -19,8 +20,16 @@ Namespace AxPATCHERLib
         End Property
 
         Public Sub GetPatchControlMutex()
-            patchMutex = New Mutex(False, "DALNELIO Patch Control")
-            patchMutex.WaitOne()
+            Directory.CreateDirectory(StateDir)
+            patchLock = New FileStream(Path.Combine(StateDir, "PatchControl.lock"), FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.ReadWrite)
+            Do
+                Try
+                    patchLock.Lock(0, 1)
+                    Exit Do
+                Catch ex As IOException
+                    Thread.Sleep(100)
+                End Try
+            Loop
         End Sub
 
         Public ReadOnly Property InstalledPatchIDs As New PatchIDList(Path.Combine(StateDir, "InstalledPatchIDs.txt"))
@@ -32,10 +41,9 @@ Namespace AxPATCHERLib
         End Sub
 
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-            If disposing AndAlso patchMutex IsNot Nothing Then
-                patchMutex.ReleaseMutex()
-                patchMutex.Close()
-                patchMutex = Nothing
+            If disposing AndAlso patchLock IsNot Nothing Then
+                patchLock.Close()
+                patchLock = Nothing
             End If
             MyBase.Dispose(disposing)
         End Sub
