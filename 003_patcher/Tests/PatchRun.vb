@@ -20,6 +20,7 @@ Public Class PatchRun
     Public ReadOnly DocDir As String = Path.Combine(Root, "docs")
     Public ReadOnly SwitchUIDir As String = Path.Combine(Root, "SwitchUI")
     Public ReadOnly StubLog As String = Path.Combine(Root, "stubs.log")
+    Public ReadOnly LogFile As String = Path.Combine(K3Dir, "DALNELIO Patch Log.txt")
 
     Shared Sub New()
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Path.GetTempPath(), "patchrun-registry-" & Process.GetCurrentProcess().Id))
@@ -74,7 +75,7 @@ Public Class PatchRun
 
     Public ReadOnly Property Log As String
         Get
-            Return IO.File.ReadAllText(Path.Combine(K3Dir, "DALNELIO Patch Log.txt"))
+            Return IO.File.ReadAllText(LogFile)
         End Get
     End Property
 

@@ -64,10 +64,9 @@ Public Class PatcherRunTests
         Using run As New PatchRun()
             PatchRun.Put(Path.Combine(run.Update, "AHD5Patch.exe"), "ahd", Newer)
             Directory.CreateDirectory(Path.Combine(run.CommonDir, "AHD"))
-            Dim logFile = Path.Combine(run.K3Dir, "DALNELIO Patch Log.txt")
             Using first = run.Start("Standard")
                 ' The first holds the patch control before it logs anything to the install folder.
-                Do Until File.Exists(logFile) AndAlso run.Log.Contains("Patching AHD html files")
+                Do Until File.Exists(run.LogFile) AndAlso run.Log.Contains("Patching AHD html files")
                     Assert.False(first.HasExited, "The first patcher ended before it reached the AHD patch.")
                     Threading.Thread.Sleep(50)
                 Loop
@@ -76,7 +75,7 @@ Public Class PatcherRunTests
                 Assert.True(first.HasExited)
             End Using
 
-            Dim lines = File.ReadAllLines(logFile)
+            Dim lines = File.ReadAllLines(run.LogFile)
             Dim firstEnded = Array.FindIndex(lines, Function(line) line.Contains("kesireader.xpi"))
             Dim secondBegan = Array.FindIndex(lines, Function(line) line.Contains("which brings Dutch Welnemex 3000"))
             Assert.InRange(firstEnded, 0, secondBegan - 1)
