@@ -32,6 +32,7 @@ Public Class PatcherRunTests
             Assert.Equal(File.ReadAllText(PatchRun.FirstLog).Length, run.Log.Length)
             Assert.Contains("Installing Update 14.23, build 98 - which brings Standard Welnemex 3000", run.Log)
             Assert.Equal("sfx", File.ReadAllText(Path.Combine(PatchRun.AppData, "Patches", "Completed Patches", "Update 14.23.exe")))
+            Assert.Equal({"Update 14.23.exe"}, File.ReadAllLines(Path.Combine(PatchRun.AppData, "InstalledPatchIDs.txt")))
         End Using
     End Sub
 

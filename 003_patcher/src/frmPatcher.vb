@@ -208,7 +208,7 @@ Friend Class frmPatcher
         End If
 
 
-        boolPatchCountIncr = False
+        boolPatchCountIncr = True
         ' DALNELIOBand.dll is unregistered while the old copy is still in place, and only if that
         ' file exists. It is registered again near the end, after the new copy is in Apps.
         UnregOcx(System.IO.Path.Combine(K3Apps, "DALNELIOBand.dll"))
@@ -990,12 +990,15 @@ L1:
         ' temporary name, handed to patcher.MoveFile, and a reboot is flagged. The temporary name
         ' drops the last four characters and appends "1", so "TTS.ocx" becomes "TTS1".
         If Err.Number = 70 Then
+            Err.Clear()
             strTempFile = strFullToFile.Substring(0, strFullToFile.Length - 4) & "1"
             FileCopy(strFile, strTempFile)
-            patcher.MoveFile(strTempFile, strFullToFile)
-            boolRebootNeeded = True
-            LogAction("A Reboot will be required to install " & strFullToFile & ".")
-            Err.Clear()
+            ' If that copy fails too, its error stays set and counts as a failure below.
+            If Err.Number = 0 Then
+                patcher.MoveFile(strTempFile, strFullToFile)
+                boolRebootNeeded = True
+                LogAction("A Reboot will be required to install " & strFullToFile & ".")
+            End If
         End If
 
         ' Any error still set here marks the whole patch as failed, but the caller keeps copying
