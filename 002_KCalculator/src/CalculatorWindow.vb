@@ -78,7 +78,7 @@ Public MustInherit Class CalculatorWindow
                 calculator.Clear()
                 spoken = GetMsg(6)
             Case Else
-                If keyCode <> 114 OrElse Not keepsEntries Then Exit Sub
+                If keyCode <> Keys.F3 OrElse Not keepsEntries Then Exit Sub
                 ReadEntries()
                 ignore = True
                 Exit Sub
@@ -95,21 +95,21 @@ Public MustInherit Class CalculatorWindow
     ''' <summary>The calculator's character for a Windows key code, or ChrW(0) for no key of its own.</summary>
     Private Shared Function CalculatorKey(ByVal keyCode As Short, ByVal shifted As Boolean) As Char
         Select Case keyCode
-            Case 96 To 105 : Return ChrW(keyCode - 48)  ' keypad digits
-            Case 106 : Return "*"c
-            Case 107 : Return "+"c
-            Case 109 : Return "-"c
-            Case 110 : Return "."c
-            Case 111 : Return "/"c
-            Case 13 : Return "="c                      ' Enter
-            Case 8 : Return ChrW(8)                    ' Backspace
-            Case 46 : Return ChrW(127)                 ' Delete
-            Case 56 : Return If(shifted, "*"c, "8"c)
-            Case 187 : Return If(shifted, "+"c, ChrW(0))
-            Case 48 To 57 : Return If(shifted, ChrW(0), ChrW(keyCode))
-            Case 189 : Return If(shifted, ChrW(0), "-"c)
-            Case 190 : Return If(shifted, ChrW(0), "."c)
-            Case 191 : Return If(shifted, ChrW(0), "/"c)
+            Case Keys.NumPad0 To Keys.NumPad9 : Return ChrW(keyCode - 48)
+            Case Keys.Multiply : Return "*"c
+            Case Keys.Add : Return "+"c
+            Case Keys.Subtract : Return "-"c
+            Case Keys.Decimal : Return "."c
+            Case Keys.Divide : Return "/"c
+            Case Keys.Enter : Return "="c
+            Case Keys.Back : Return ChrW(8)
+            Case Keys.Delete : Return ChrW(127)
+            Case Keys.D8 : Return If(shifted, "*"c, "8"c)
+            Case Keys.Oemplus : Return If(shifted, "+"c, ChrW(0))
+            Case Keys.D0 To Keys.D9 : Return If(shifted, ChrW(0), ChrW(keyCode))
+            Case Keys.OemMinus : Return If(shifted, ChrW(0), "-"c)
+            Case Keys.OemPeriod : Return If(shifted, ChrW(0), "."c)
+            Case Keys.OemQuestion : Return If(shifted, ChrW(0), "/"c)
         End Select
         Return ChrW(0)
     End Function

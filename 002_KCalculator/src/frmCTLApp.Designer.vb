@@ -11,7 +11,7 @@ Partial Class frmCTLApp
                 Static fTerminateCalled As Boolean
                 If Disposing Then
                         If Not fTerminateCalled Then
-                                Form_Terminate_renamed()
+                                Form_Terminate()
                                 fTerminateCalled = True
                         End If
                         If Not IsNothing(components) Then

@@ -38,7 +38,7 @@ Friend Class frmCTLApp
         ''' <summary>
         ''' Dispose calls this at most once, guarded by its static flag.
         ''' </summary>
-        Private Sub Form_Terminate_renamed()
+        Private Sub Form_Terminate()
             ' releases all of the form references that were passed through at load time
             ' object release time
             objKeyDownForm = Nothing
@@ -118,7 +118,7 @@ Friend Class frmCTLApp
         Private Sub KeyCapture_KeyDownEvent(ByVal eventSender As System.Object, ByVal eventArgs As AxKEYCAPTURELib._DKeyCaptureEvents_KeyDownEvent) Handles KeyCapture.KeyDownEvent
             ' turns on the ctrlkey down flag when ctrl is pressed.
             ' set the ctrl key down flag for key up analysis
-            boolCtrlDown = eventArgs.keyCode = 17
+            boolCtrlDown = eventArgs.keyCode = Keys.ControlKey
             ' we have to notify the appropriate form for what happens on the key down event
             Dim boolIgnoreIt As Boolean
             ' This stays False unless NotifyKeyDown changes it. If it comes back True, the key is
@@ -129,7 +129,7 @@ Friend Class frmCTLApp
             ' so printing the form in grid failed when you used a hotkey while the form was visible.
             If boolInMenus Then
                 ' F1 pressed on a menu
-                If eventArgs.keyCode = 112 Then
+                If eventArgs.keyCode = Keys.F1 Then
                     ' say popup type (fake popup)
                     HandleMenuHelp()
                     ' should optionally just do this to avoid popup
@@ -140,7 +140,7 @@ Friend Class frmCTLApp
                 ' determines which key down form to notify.
                 ' note that we would normally notify a form based on which form was active, but
                 ' for this program we have to consider that a control window is open when this occurs.
-                If eventArgs.keyCode = 27 Then
+                If eventArgs.keyCode = Keys.Escape Then
                     ' escape pressed when not in a popup
                     HandleEscape()
                 End If
@@ -203,7 +203,7 @@ Friend Class frmCTLApp
         End Property
         Private Sub KeyCapture_KeyUpEvent(ByVal eventSender As System.Object, ByVal eventArgs As AxKEYCAPTURELib._DKeyCaptureEvents_KeyUpEvent) Handles KeyCapture.KeyUpEvent
             ' if ctrl was the key up and the control key down flag was true
-            If eventArgs.keyCode = 17 And boolCtrlDown Then
+            If eventArgs.keyCode = Keys.ControlKey And boolCtrlDown Then
                 ShutUp()
             End If
             ' turn off the ctrl down flag
