@@ -103,9 +103,7 @@ Friend Class frmPatcher
 
         patcher.GetPatchControlMutex()   'this mutex is release by patcher's Class_Terminate
 
-        Dim strAppPath As String
-        strAppPath = System.AppDomain.CurrentDomain.BaseDirectory
-        PatcherPath = strAppPath
+        PatcherPath = System.AppDomain.CurrentDomain.BaseDirectory
 
         Dim dTemp As String, strVer As String, lStringLen As Integer
         ' Both API calls fill the 256-character buffer and return the length written. Left trims
@@ -125,7 +123,6 @@ Friend Class frmPatcher
         ' "D:\Apps\Welnemex 3000", then AutoPatchDir is "D:\Apps\Diags".
         AutoPatchDir = System.IO.Path.GetDirectoryName(K3Dir)
         AutoPatchDir = System.IO.Path.Combine(AutoPatchDir, "Diags")
-        K3Dir = K3Dir
         K3Apps = System.IO.Path.Combine(K3Dir, "Apps")
         CommonConvert = System.IO.Path.Combine(CommonDir, "Converters")
         K3Asms = System.IO.Path.Combine(K3Dir, "Asms")
